@@ -55,7 +55,7 @@ Public Class WebServer
 
             If "/replay.aspx" = path Then
                 If request.HttpMethod = "GET" Then
-                    html = My.Resources.replay.Replace("<tiptitle>", HtmlEncode(comm.decode(request.QueryString.Item("title"))))
+                    html = My.Resources.replay.Replace("<tiptitle>", HtmlEncode(comm.Comm.decode(request.QueryString.Item("title"))))
                     html = html.Replace("<tipid>", HtmlEncode(request.QueryString.Item("id")))
                 Else
                     Dim reader As StreamReader = Nothing
@@ -96,7 +96,7 @@ Public Class WebServer
     Private Function ProcReplay(ByVal post As String, ByVal strRef As String) As String
         Dim html As String = ""
         Dim p As New comm.HttpProc("http://community.zenvidex.net/Expert/reply.asp", post)
-        p.cookiePost = comm.CL
+        p.cookiePost = comm.Comm.CL
         html = p.Proc
         p = Nothing
         If html.IndexOf("ZENVIDEX 用户登录") > 0 Then
@@ -119,7 +119,7 @@ Public Class WebServer
         Dim uul As New Uri(url)
         Dim html As String = ""
         Dim p As New comm.HttpProc(url)
-        p.cookiePost = comm.CL
+        p.cookiePost = comm.Comm.CL
         html = p.Proc()
         p = Nothing
         If Len(html) = 0 Then
@@ -139,32 +139,32 @@ Public Class WebServer
         b = My.Resources.Issue
         b = b.Replace("<%#comm.config.LbFontName%>", "宋体")
         b = b.Replace("<%#comm.config.LbFontSize%>", "12")
-        b = b.Replace("<%#XML.Issue.TopicName%>", comm.html(p2.Issue.TopicName))
-        b = b.Replace("<%#XML.Issue.TopicName2%>", comm.encode(p2.Issue.TopicName))
+        b = b.Replace("<%#XML.Issue.TopicName%>", comm.Comm.html(p2.Issue.TopicName))
+        b = b.Replace("<%#XML.Issue.TopicName2%>", comm.Comm.encode(p2.Issue.TopicName))
 
         b = b.Replace("<%#XML.Issue.TopicId%>", p2.Issue.TopicId)
 
         b = b.Replace("<%#XML.Issue.PostUserName%>", p2.Issue.PostUserName)
-        b = b.Replace("<%#XML.Issue.PostUserNickName%>", comm.html(p2.Issue.PostUserNickName))
+        b = b.Replace("<%#XML.Issue.PostUserNickName%>", comm.Comm.html(p2.Issue.PostUserNickName))
         b = b.Replace("<%#XML.Issue.ranknum%>", p2.Issue.ranknum)
         b = b.Replace("<%#XML.Issue.credit%>", p2.Issue.credit)
         b = b.Replace("<%#XML.Issue.RoomName%>", p2.Issue.RoomName)
         b = b.Replace("<%#XML.Issue.Point%>", p2.Issue.Point.ToString())
         b = b.Replace("<%#XML.Issue.ReplyNum%>", p2.Issue.ReplyNum.ToString())
         b = b.Replace("<%#XML.Issue.PostDateTime%>", p2.Issue.PostDateTime.ToString())
-        b = b.Replace("<%#XML.Issue.Content%>", comm.html(p2.Issue.Content))
+        b = b.Replace("<%#XML.Issue.Content%>", comm.Comm.html(p2.Issue.Content))
         Ds.Append(b)
         If p2.Replys.Count > 0 Then
             For Each item As C_ZENVIDEX In p2.Replys
                 b = My.Resources.Replys
                 b = b.Replace("<%#PostUserName%>", item.PostUserName)
-                b = b.Replace("<%#PostUserNickName%>", comm.html(item.PostUserNickName))
+                b = b.Replace("<%#PostUserNickName%>", comm.Comm.html(item.PostUserNickName))
                 b = b.Replace("<%#rank%>", item.rank)
                 b = b.Replace("<%#ranknum%>", item.ranknum)
                 b = b.Replace("<%#credit%>", item.credit)
                 b = b.Replace("<%#PostDateTime%>", item.PostDateTime.ToString())
                 b = b.Replace("<%#Point%>", item.Point.ToString())
-                b = b.Replace("<%#Content%>", comm.html(item.Content))
+                b = b.Replace("<%#Content%>", comm.Comm.html(item.Content))
                 b = b.Replace("<%#comm.config.LbFontName%>", "宋体")
                 b = b.Replace("<%#comm.config.LbFontSize%>", "12")
 
@@ -174,7 +174,7 @@ Public Class WebServer
             Ds.Append(My.Resources.noReplays)
         End If
         Ds.Append("<a name=""R""></a>")
-        If comm.CL Is Nothing Then
+        If comm.Comm.CL Is Nothing Then
             Ds.Append("<table><tr><td colspan=""5""><center><font color=red>你还没有登录！！</font></center></td></tr></table>")
         Else
             b = My.Resources.replay
@@ -230,7 +230,7 @@ Public Class WebServer
         If ReadMsg.EndsWith(",") Then
             ReadMsg = ReadMsg.Substring(0, ReadMsg.Length - 1)
         End If
-        Dim p As New comm.HttpProc(ReadMsg, comm.CL)
+        Dim p As New comm.HttpProc(ReadMsg, comm.Comm.CL)
         p.Proc()
         sb.Append("<table border=""1"" cellpadding=""0"" cellspacing=""0"" style=""border-collapse: collapse"" bordercolor=""#808080"" width=""630"" id=""AutoNumber2"" bgcolor=""#008080""><tr><td width=""100%""><font color=""#FFFFFF""><b>非系统信息：</b></font><a name=""noSystemMessage""><font color=""#FFFFFF""><a href=""#noSystemMessage""><font color=""#FFFFFF"">非系统消息<font></a> <a href=""#MyRecentlyPostMessage""><font color=""#FFFFFF"">我最近的消息<font></a> <a href=""#newMessage""><font color=""#FFFFFF"">新消息<font></a><font></td></tr></table>")
         newmsg = cm.GetNewMsg(msgType.noSystemMessage)
@@ -252,7 +252,7 @@ Public Class WebServer
         Dim uul As New Uri(url)
         Dim html As String = ""
         Dim p As New comm.HttpProc(url)
-        p.cookiePost = comm.CL
+        p.cookiePost = comm.Comm.CL
         html = p.Proc
         p = Nothing
         If Len(html) = 0 Then Return ""
@@ -276,12 +276,12 @@ Public Class WebServer
         Dim mc As MatchCollection
         Dim m As Match
         If Len(key) > 0 Then
-            sb.AppendLine("<title>" & comm.Match(key, html, "TITLE") & "</title>")
+            sb.AppendLine("<title>" & comm.RegMatch.Match(key, html, "TITLE") & "</title>")
             sb.AppendLine("<table style=""font-family: 宋体; font-size: 9pt;"" width=""100%"" cellspacing=""0"" cellpadding=""0""")
             sb.AppendLine("    style=""border-collapse: collapse"" bordercolor=""#111111"">")
             sb.AppendLine("    <tr><td colspan=""5""> 当前：<font size=""+2"" color=""red""><b><i>〓")
 
-            sb.AppendLine(comm.Match(key, html, "TITLE"))
+            sb.AppendLine(comm.RegMatch.Match(key, html, "TITLE"))
             sb.AppendLine("</i></b></font>&nbsp;")
             If url.IndexOf("ForumList") > 0 Then
                 key = "<a href=""/Message_Board/Send.asp\?sendto=(?<BBSADMIN>.*?)"">\1</a>"
@@ -290,10 +290,10 @@ Public Class WebServer
                 key = "<a href=""http://message.zenvidex.net/SendMessage\.aspx\?To=(?<BBSADMIN>.*?)"">\1</a>"
 
             End If
-            mc = comm.Matches(key, html)
+            mc = comm.RegMatch.Matches(key, html)
             If mc.Count > 0 Then
                 sb.AppendLine("斑竹：")
-                For Each m In comm.Matches(key, html)
+                For Each m In comm.RegMatch.Matches(key, html)
                     sb.AppendLine(m.Result("${BBSADMIN}") & "、")
                 Next
             ElseIf url.IndexOf("myforum.asp") = 0 Then
@@ -303,10 +303,10 @@ Public Class WebServer
             sb.AppendLine("</td></tr>")
             sb.AppendLine("   <tr><td colspan=""5"">")
             key = "<font color=red>(?<ID>\d+)</font>"
-            iCurPageIndex = comm.Match(key, html, "ID")
+            iCurPageIndex = comm.RegMatch.Match(key, html, "ID")
             iPages = 0
             key = "<a href='(?<URL>.*?)'>(?<PAGE>\d+)</a>"
-            mc = comm.Matches(key, html)
+            mc = comm.RegMatch.Matches(key, html)
             Dim i As Integer = 0
             If mc.Count > 0 Then
                 iPages = mc.Count / 2
@@ -386,7 +386,7 @@ Public Class WebServer
             End If
 
             If url.IndexOf("forumlist.asp") > 0 Then
-                mc = comm.Matches("smallclassid=(?<ID>\d+)", html)
+                mc = comm.RegMatch.Matches("smallclassid=(?<ID>\d+)", html)
                 If mc.Count >= 3 Then
                     sb.Append("<font color=""#0099CC""><b>【</b></font>")
                     sb.Append("<a href='/Expert/member/myforum.asp?TypeNum=1&smallclassid=" & mc.Item(0).Result("${ID}") & "'>我的问题</a> ")
@@ -395,20 +395,20 @@ Public Class WebServer
                     sb.Append("<font color=""#0099CC""><b>】</b></font>")
                 End If
             End If
-            mc = comm.Matches("/Expert/ForumList.asp\?typenum=(?<TYPE>\d+)&Roomid=(?<ID>\d+)", html)
+            mc = comm.RegMatch.Matches("/Expert/ForumList.asp\?typenum=(?<TYPE>\d+)&Roomid=(?<ID>\d+)", html)
             If mc.Count >= 2 Then
                 sb.Append("<font color=""#0099CC""><b>【</b></font>")
-                If comm.Match("typenum=2&Roomid=", html) Then
+                If comm.RegMatch.Match("typenum=2&Roomid=", html) Then
                     sb.Append("<a href='/Expert/ForumList.asp?typenum=2&Roomid=" & mc.Item(0).Result("${ID}") & "'>已解决</a> ")
                 Else
                     sb.Append("已解决 ")
                 End If
-                If comm.Match("typenum=1&Roomid=", html) Then
+                If comm.RegMatch.Match("typenum=1&Roomid=", html) Then
                     sb.Append("<a href='/Expert/ForumList.asp?typenum=1&Roomid=" & mc.Item(0).Result("${ID}") & "'>未解决</a> ")
                 Else
                     sb.Append("未解决 ")
                 End If
-                If comm.Match("typenum=3&Roomid=", html) Then
+                If comm.RegMatch.Match("typenum=3&Roomid=", html) Then
                     sb.Append("<a href='/Expert/ForumList.asp?typenum=3&Roomid=" & mc.Item(0).Result("${ID}") & "'>精华</a>")
                 Else
                     sb.Append("精华")
@@ -435,7 +435,7 @@ Public Class WebServer
                 key = "<td class='WithBreaks'>(?<S>.*?)<a href='/Expert/TopicView.asp\?id=(?<ID>\d+)' target='_blank'>(?<TITLE>.*?)</a>（(?<AUTHOR>.*?)）</td><td width='30' align='right'>(?<MARK>\d+)</td><td width='30' align='right'>(?<REVIEWCOUNT>\d+)</td><td width='80' align='right'>(?<TIME>.*?)</td>"
 
             End If
-            mc = comm.Matches(key, html)
+            mc = comm.RegMatch.Matches(key, html)
             If mc.Count > 0 Then
                 For i = 0 To mc.Count - 1
                     sb.AppendLine("    <tr height=""22""")

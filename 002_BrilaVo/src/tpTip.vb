@@ -1,0 +1,10 @@
+''' <summary>
+''' A page showing one topic, or the short messages.
+''' </summary>
+Public Class tpTip
+    Inherits tpBase
+
+    Public Shared Sub ShowTP(ByVal url As String, ByVal tc As TabControl)
+        Show(New tpTip, url, tc)
+    End Sub
+End Class
