@@ -3,8 +3,8 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 Public Class FrmMain
 
-    Private m As WebServer
-    Dim t As System.Threading.Thread
+    Private m As New WebServer
+    Dim t As New System.Threading.Thread(AddressOf m.Main)
     Private Sub FrmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Visible = False
         t.Start()
@@ -111,8 +111,8 @@ Public Class FrmMain
 
         Dim Filename As String = ""
         ' For example, "begin.js" gives LocalPath "/tree/TreeNodeData/begin.js", so the cache file
-        ' is StartupPath & "\tree\TreeNodeData\begin.js".
-        Filename = Application.StartupPath & pageUri.LocalPath.Replace("/", "\")
+        ' is tree/TreeNodeData/begin.js under StartupPath, with the system's separator.
+        Filename = Application.StartupPath & pageUri.LocalPath.Replace("/", IO.Path.DirectorySeparatorChar)
 
 
         Dim enc = Encoding.GetEncoding("GB2312")
@@ -282,7 +282,7 @@ Public Class FrmMain
         tc.SelectedTab.Dispose()
     End Sub
 
-    Private Sub FrmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub FrmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
 
         If e.CloseReason <> CloseReason.WindowsShutDown Then e.Cancel = True : Me.Hide()
     End Sub
@@ -323,7 +323,7 @@ Public Class FrmMain
             Dim csm As New ZenvidexMsg
             Me.tbMsg.Visible = csm.CheckHasNewMsg()
             If Me.tbMsg.Visible Then
-                My.Computer.Audio.Play("wav\新消息.wav")
+                My.Computer.Audio.Play(IO.Path.Combine("wav", "新消息.wav"))
 
             End If
         End If
@@ -348,7 +348,7 @@ Public Class FrmMain
         Process.Start("http://search.zenvidex.net/lt/search.asp?key=" & System.Web.HttpUtility.UrlEncode(tbKw.Text, System.Text.Encoding.GetEncoding("gb2312")))
     End Sub
 
-    Private Sub tbAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbAbout.Click
+    Private Sub tbAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbAbout.Click, nfcmAbout.Click
         Process.Start("http://blog.example/software/release.aspx")
     End Sub
 End Class

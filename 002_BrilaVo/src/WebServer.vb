@@ -55,8 +55,8 @@ Public Class WebServer
 
             If "/replay.aspx" = path Then
                 If request.HttpMethod = "GET" Then
-                    html = My.Resources.replay.Replace("<tiptitle>", HtmlEncode(comm.Comm.decode(request.QueryString.Item("title"))))
-                    html = html.Replace("<tipid>", HtmlEncode(request.QueryString.Item("id")))
+                    html = My.Resources.replay.Replace("<%#tiptitle%>", HtmlEncode(comm.Comm.decode(request.QueryString.Item("title"))))
+                    html = html.Replace("<%#tipid%>", HtmlEncode(request.QueryString.Item("id")))
                 Else
                     Dim reader As StreamReader = Nothing
                     Dim post As String = ""

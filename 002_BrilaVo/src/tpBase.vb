@@ -18,7 +18,7 @@ Public Class tpBase
     ''' <summary>
     ''' Adds tp to tc, selects it and shows url in it.
     ''' </summary>
-    Protected Shared Sub Show(ByVal tp As tpBase, ByVal url As String, ByVal tc As TabControl)
+    Protected Shared Sub ShowPage(ByVal tp As tpBase, ByVal url As String, ByVal tc As TabControl)
         tc.TabPages.Add(tp)
         tc.SelectedTab = tp
         tp.wb.Navigate(url)

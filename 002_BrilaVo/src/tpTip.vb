@@ -5,6 +5,6 @@ Public Class tpTip
     Inherits tpBase
 
     Public Shared Sub ShowTP(ByVal url As String, ByVal tc As TabControl)
-        Show(New tpTip, url, tc)
+        ShowPage(New tpTip, url, tc)
     End Sub
 End Class

@@ -6,7 +6,7 @@ Public Class tpTipsList
     Inherits tpBase
 
     Public Shared Sub ShowTP(ByVal url As String, ByVal tc As TabControl)
-        Show(New tpTipsList, url, tc)
+        ShowPage(New tpTipsList, url, tc)
     End Sub
 
     Protected Overrides Sub wb_Navigating(ByVal sender As Object, ByVal e As WebBrowserNavigatingEventArgs)

@@ -6,7 +6,7 @@ Namespace comm
         Public Shared Sub SaveFile(filename As String, content As String)
             Dim sw As StreamWriter = Nothing
             Dim dir As String = ""
-            dir = filename.Substring(0, filename.LastIndexOf("\") + 1)
+            dir = filename.Substring(0, filename.LastIndexOf(Path.DirectorySeparatorChar) + 1)
             '父目录不存在则创建
             If Not Directory.Exists(dir) Then
                 Directory.CreateDirectory(dir)
