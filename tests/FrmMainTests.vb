@@ -7,6 +7,11 @@ Public Class MainWindow
     Implements IDisposable
     Public ReadOnly Form As New FrmMain
 
+    ' The tree's cache lies under the program's folder, here the test runner's.
+    Public Sub New()
+        If IO.Directory.Exists(IO.Path.Combine(Application.StartupPath, "tree")) Then IO.Directory.Delete(IO.Path.Combine(Application.StartupPath, "tree"), True)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Form.Dispose()
     End Sub
@@ -47,18 +52,65 @@ Public Class FrmMainTests
     End Sub
 
     <Fact>
-    Public Sub ProgramStartsWithItsPageServer()
+    Public Sub ProgramStartsWithItsPageServerAndCachesTheTree()
         InFreshDatabase()
+        Dim cache As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "tree", "TreeNodeData", "begin.js")
+        IO.File.Delete(cache)
+        Assert.NotNull(Site)
         Dim p As Process = Process.Start(New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BrilaVo.exe") & """") With {.UseShellExecute = False, .WorkingDirectory = Environment.CurrentDirectory})
         Try
             Dim h As New BrilaVo.comm.HttpProc("http://127.0.0.1:" & BrilaVo.My.MySettings.Default.ServerPort & "/listmessage.aspx")
             For n As Integer = 1 To 60
-                If h.Proc().Contains("<title>短消息</title>") Or p.HasExited Then Exit For
+                If (h.Proc().Contains("<title>短消息</title>") And IO.File.Exists(cache)) Or p.HasExited Then Exit For
                 Thread.Sleep(1000)
             Next
             Assert.Contains("<title>短消息</title>", h.ResHtml)
+            Assert.Contains("tree.nodes['1_2']", IO.File.ReadAllText(cache))
         Finally
             If Not p.HasExited Then p.Kill()
         End Try
+    End Sub
+    Private Sub Run(ByVal method As String, ByVal ParamArray args() As Object)
+        GetType(FrmMain).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, args)
+    End Sub
+
+    Private Shared Function Texts(ByVal nodes As TreeNodeCollection) As String
+        Return String.Join(",", nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+    End Function
+
+    <Fact>
+    Public Sub TreeNodesLoadTheirChildrenAndOpenTheirPages()
+        f.tvMain.Nodes.Clear()
+        Run("LoadTreeNodes", "begin.js", f.tvMain.Nodes, False)
+        Assert.Equal("我感兴趣的社区,短消息,配置我感兴趣的社区,.NET技术,Web开发,我的问题", Texts(f.tvMain.Nodes))
+        Dim cls As comm.jsTreeNode = DirectCast(f.tvMain.Nodes(3), comm.jsTreeNode)
+        Dim n As Integer = f.tc.TabPages.Count
+        f.tvMain.SelectedNode = cls
+        Run("tvMain_AfterSelect", f.tvMain, New TreeViewEventArgs(cls))
+        Assert.Equal("VB,C#", Texts(cls.Nodes))
+        Assert.IsType(Of tpTipsList)(f.tc.SelectedTab)
+        f.tvMain.SelectedNode = cls.Nodes(0)
+        Assert.Equal("http://127.0.0.1:" & BrilaVo.My.MySettings.Default.ServerPort & "/expert/forumlist.asp?typenum=1&roomid=11",
+                     f.U2u("http://community.zenvidex.net/Expert/ForumList.asp?typenum=1&" & DirectCast(cls.Nodes(0), comm.jsTreeNode).data))
+    End Sub
+
+    <Fact>
+    Public Sub DefaultUserIsWelcomedWithHisRoomsAndCanBeSwitched()
+        InFreshDatabase()
+        Dim da As New Da_TB_LoginUser
+        Dim alice As entity_TB_LoginUser = LoginAs("alice", "alice123")
+        alice.Default = &HFF
+        da.addNew(alice)
+        da.addNew(LoginAs("bob", "bob123"))
+        GetType(frmLogin).GetField("_HistoryUsers", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
+        f.tvMain.Nodes.Clear()
+        Run("LoadTreeNodes", "begin.js", f.tvMain.Nodes, False)
+        Run("CheckDefaultuser", "")
+        Assert.Equal("欢迎：alice", f.lLoginText.Text)
+        Assert.Equal("VB,ASP.NET", Texts(f.tvMain.Nodes(0).Nodes))
+        Run("ChangeUser_Click", New ToolStripMenuItem("bob"), EventArgs.Empty)
+        Assert.Equal("欢迎：bob", f.lLoginText.Text)
+        Assert.Equal("C#", Texts(f.tvMain.Nodes(0).Nodes))
+        Assert.Equal("1002", comm.Comm.CL("userid").Value)
     End Sub
 End Class

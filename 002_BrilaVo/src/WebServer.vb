@@ -55,7 +55,7 @@ Public Class WebServer
 
             If "/replay.aspx" = path Then
                 If request.HttpMethod = "GET" Then
-                    html = My.Resources.replay.Replace("<%#tiptitle%>", HtmlEncode(comm.Comm.decode(request.QueryString.Item("title"))))
+                    html = My.Resources.replay.Replace("<%#tiptitle%>", HtmlEncode(comm.Comm.decode(comm.RegMatch.Match("[?&]title=(?<T>[^&]*)", request.RawUrl, "T"))))
                     html = html.Replace("<%#tipid%>", HtmlEncode(request.QueryString.Item("id")))
                 Else
                     Dim reader As StreamReader = Nothing

@@ -64,6 +64,7 @@ Public Class ZenvidexMsg
         strUrl = String.Format("http://message.zenvidex.net/SendMessage.aspx")
         strPostdata = String.Format(postdata, strTo, strContent)
         strRefUrl = strUrl
+        cookiePost = comm.Comm.CL
         Proc()
 
         If ResHtml.IndexOf("已经成功发送短消息，请关闭页面！") > -1 Then
