@@ -113,4 +113,18 @@ Public Class FrmMainTests
         Assert.Equal("C#", Texts(f.tvMain.Nodes(0).Nodes))
         Assert.Equal("1002", comm.Comm.CL("userid").Value)
     End Sub
+    <Fact>
+    Public Sub MessageCheckShowsTheButtonAndPlaysTheSound()
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Assert.True(IO.File.Exists(IO.Path.Combine("wav", "新消息.wav")))
+        comm.Comm.SetDefuser(LoginAs("bob", "bob123"))
+        Call New ZenvidexMsg().PostMsg("dave", "请看一下")
+        comm.Comm.SetDefuser(LoginAs("dave", "dave123"))
+        GetType(FrmMain).GetField("i", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, 0)
+        Run("TimerMsg_Tick", f.TimerMsg, EventArgs.Empty)
+        Assert.True(f.tbMsg.Available)
+        Run("tbMsg_Click", f.tbMsg, EventArgs.Empty)
+        Assert.False(f.tbMsg.Available)
+        Assert.IsType(Of tpTip)(f.tc.SelectedTab)
+    End Sub
 End Class

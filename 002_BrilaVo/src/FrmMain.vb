@@ -22,7 +22,8 @@ Public Class FrmMain
         ' CheckDefaultuser has just set i to 0, so the first tick checks for messages.
         TimerMsg.Start()
         Me.WindowState = FormWindowState.Maximized
-        Me.Visible = True
+        ' The form shows when Load returns. Showing it again here never returns under Mono, whose
+        ' X11 driver waits for a second map of the window, and the timer never ticks.
     End Sub
 
     ''' <summary>
