@@ -127,4 +127,11 @@ Public Class FrmMainTests
         Assert.False(f.tbMsg.Available)
         Assert.IsType(Of tpTip)(f.tc.SelectedTab)
     End Sub
+    <Fact>
+    Public Sub ClosingTheWindowHidesIt()
+        Dim e As New FormClosingEventArgs(CloseReason.UserClosing, False)
+        GetType(Form).GetMethod("OnFormClosing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {e})
+        Assert.True(e.Cancel)
+        Assert.False(f.Visible)
+    End Sub
 End Class
