@@ -295,7 +295,8 @@ Public Class FrmMain
     End Sub
 
     Private Sub nfcmClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nfcmClose.Click
-        If MsgBox("确定关闭？", MsgBoxStyle.OkCancel, "确认") = MsgBoxResult.Ok Then Dispose()
+        ' The icon leaves the tray first: under Mono, one still shown at exit can hang the process.
+        If MsgBox("确定关闭？", MsgBoxStyle.OkCancel, "确认") = MsgBoxResult.Ok Then NF.Visible = False : Dispose()
     End Sub
 
     Private Sub tbUiLayOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbUiLayOut.Click
