@@ -305,10 +305,9 @@ Public Class Site
 
     Private Function Reply(ByVal form As Specialized.NameValueCollection, ByVal user As XElement) As String
         Dim t As XElement = Data.<Topic>.FirstOrDefault(Function(x) x.@Id = form("TopicID"))
-        Dim last = If(t Is Nothing, Nothing, t.<Reply>.Reverse().Take(3).ToList())
-        If t Is Nothing Then
-            Return "<html><body>错误代码:没有这个问题</body></html>"
-        ElseIf LastReply.ContainsKey(user.@Name) AndAlso (Date.Now - LastReply(user.@Name)).TotalSeconds < ReplyInterval Then
+        If t Is Nothing Then Return "<html><body>错误代码:没有这个问题</body></html>"
+        Dim last = t.<Reply>.Reverse().Take(3).ToList()
+        If LastReply.ContainsKey(user.@Name) AndAlso (Date.Now - LastReply(user.@Name)).TotalSeconds < ReplyInterval Then
             Return "<html><body>你回复太快了，请稍后再回复。</body></html>"
         ElseIf last.Count = 3 AndAlso last.All(Function(r) r.@Author = user.@Name) Then
             Return "<html><body>连续的回复不能超过3次，请等待别人回复。</body></html>"

@@ -72,7 +72,7 @@ Namespace comm
                     End Using
                 End Using
             Catch ex As Exception
-                ResHtml = ""
+                ' A failed request leaves ResHtml "".
             End Try
             Return ResHtml
         End Function
