@@ -33,16 +33,12 @@ Public Class ForumTests
     <Fact>
     Public Sub TopicShowsQuestionRepliesAndReplyForm()
         comm.Comm.SetDefuser(LoginAs("alice", "alice123"))
-        BrilaVo.My.MySettings.Default.Signing = "——爱丽丝"
-        BrilaVo.My.MySettings.Default.UseSigning = True
         Dim html As String = Page("/expert/topicview1.asp?id=3")
         Assert.Contains("My.Settings保存在哪里？", html)
         Assert.Contains("用户设置保存以后去了哪个文件？", html)
         Assert.Contains("在用户目录下的user.config里。", html)
         Assert.Contains("<a href=""http://message.zenvidex.net/SendMessage.aspx?To=carol"">carol</a>", html)
         Assert.Contains("<input type=""hidden"" name=""TopicID"" value=""3"">", html)
-        Assert.Contains("<div id=""signing"" style=""display:block"">——爱丽丝</div>", html)
-        Assert.Contains("id=""UseSigning"" checked", html)
         Assert.Contains("该问题还没有回复。", Page("/expert/topicview1.asp?id=11"))
 
         comm.Comm.CL = Nothing
@@ -50,6 +46,26 @@ Public Class ForumTests
         html = Page("/replay.aspx?id=3&title=" & comm.Comm.encode("My.Settings保存在哪里？"))
         Assert.Contains("回复：My.Settings保存在哪里？", html)
         Assert.Contains("name=""TopicID"" value=""3""", html)
+        Assert.DoesNotContain("<%#", html)
+    End Sub
+
+    <Fact>
+    Public Sub SignatureIsSavedAndCarriedByTheReplyForm()
+        Dim signing As String = "——爱丽丝" & Date.Now.Ticks
+        Dim s As New frmSigning
+        s.tb_signing.Text = signing
+        s.cb_defalut.Checked = True
+        Dim t As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub() Application.OpenForms.Cast(Of Form)().Last().Close()
+        t.Start()
+        GetType(frmSigning).GetMethod("b_Ok_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(s, {s.b_Ok, EventArgs.Empty})
+        t.Dispose()
+        BrilaVo.My.MySettings.Default.Reload()
+        Assert.Equal(signing, BrilaVo.My.MySettings.Default.Signing)
+        comm.Comm.SetDefuser(LoginAs("alice", "alice123"))
+        Dim html As String = Page("/expert/topicview1.asp?id=3")
+        Assert.Contains("<div id=""signing"" style=""display:block"">" & signing & "</div>", html)
+        Assert.Contains("id=""UseSigning"" checked", html)
     End Sub
 
     Private Shared Function Reply(ByVal id As Integer, ByVal content As String) As String

@@ -57,7 +57,7 @@ Public Class FrmMainTests
         Dim cache As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "tree", "TreeNodeData", "begin.js")
         IO.File.Delete(cache)
         Assert.NotNull(Site)
-        Dim p As Process = Process.Start(New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BrilaVo.exe") & """") With {.UseShellExecute = False, .WorkingDirectory = Environment.CurrentDirectory})
+        Dim p As Diagnostics.Process = Diagnostics.Process.Start(New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BrilaVo.exe") & """") With {.UseShellExecute = False, .WorkingDirectory = Environment.CurrentDirectory})
         Try
             Dim h As New BrilaVo.comm.HttpProc("http://127.0.0.1:" & BrilaVo.My.MySettings.Default.ServerPort & "/listmessage.aspx")
             For n As Integer = 1 To 60
@@ -133,5 +133,25 @@ Public Class FrmMainTests
         GetType(Form).GetMethod("OnFormClosing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {e})
         Assert.True(e.Cancel)
         Assert.False(f.Visible)
+    End Sub
+    <Fact>
+    Public Sub SearchHandsTheGb2312KeywordToTheBrowser()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString())
+        Dim opened As String = IO.Path.Combine(dir, "opened")
+        Dim path As String = Environment.GetEnvironmentVariable("PATH")
+        IO.Directory.CreateDirectory(dir)
+        IO.File.WriteAllText(IO.Path.Combine(dir, "xdg-open"), "#!/bin/sh" & vbLf & "printf %s ""$1"" > " & opened & ".part && mv " & opened & ".part " & opened & vbLf)
+        Diagnostics.Process.Start("chmod", "+x " & IO.Path.Combine(dir, "xdg-open")).WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", dir & ":" & path)
+        Try
+            Run("tb搜索_Click", f.tb搜索, EventArgs.Empty)
+            For n As Integer = 1 To 50
+                If IO.File.Exists(opened) Then Exit For
+                Thread.Sleep(100)
+            Next
+            Assert.Equal("http://search.zenvidex.net/lt/search.asp?key=csdn%d0%a1%d6%fa%ca%d6", IO.File.ReadAllText(opened))
+        Finally
+            Environment.SetEnvironmentVariable("PATH", path)
+        End Try
     End Sub
 End Class

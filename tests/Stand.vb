@@ -55,7 +55,7 @@ Public Class PageServer
     Public Sub New()
         Call New Thread(AddressOf m.Main) With {.IsBackground = True}.Start()
         For n As Integer = 1 To 50
-            If Page("/listmessage.aspx").Length > 0 Then Exit For
+            If Page("/none.aspx").Length > 0 Then Exit For
             Thread.Sleep(100)
         Next
     End Sub

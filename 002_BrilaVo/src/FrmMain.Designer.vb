@@ -133,6 +133,7 @@ Partial Class FrmMain
         '
         'llLoginOperation
         '
+        Me.llLoginOperation.AutoSize = True
         Me.llLoginOperation.Location = New System.Drawing.Point(3, 12)
         Me.llLoginOperation.Name = "llLoginOperation"
         Me.llLoginOperation.Size = New System.Drawing.Size(32, 12)

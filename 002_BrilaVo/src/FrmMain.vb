@@ -201,6 +201,7 @@ Public Class FrmMain
         If llLoginOperation.Text = "登陆" Then
             frmLogin.ShowForm()
             CheckDefaultuser()
+            InitUsersMenu()
         End If
         If llLoginOperation.Text = "切换" Then
             tbUsersLogin.ShowDropDown()

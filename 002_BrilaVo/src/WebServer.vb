@@ -57,6 +57,7 @@ Public Class WebServer
                 If request.HttpMethod = "GET" Then
                     html = My.Resources.replay.Replace("<%#tiptitle%>", HtmlEncode(comm.Comm.decode(comm.RegMatch.Match("[?&]title=(?<T>[^&]*)", request.RawUrl, "T"))))
                     html = html.Replace("<%#tipid%>", HtmlEncode(request.QueryString.Item("id")))
+                    html = html.Replace("<%#SIGNING%>", My.Settings.Signing).Replace("<%#checked%>", If(My.Settings.UseSigning, "block", "none")).Replace("<%#checked1%>", If(My.Settings.UseSigning, "checked", ""))
                 Else
                     Dim reader As StreamReader = Nothing
                     Dim post As String = ""
