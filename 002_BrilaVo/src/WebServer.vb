@@ -57,7 +57,7 @@ Public Class WebServer
                 If request.HttpMethod = "GET" Then
                     html = My.Resources.replay.Replace("<%#tiptitle%>", HtmlEncode(comm.Comm.decode(comm.RegMatch.Match("[?&]title=(?<T>[^&]*)", request.RawUrl, "T"))))
                     html = html.Replace("<%#tipid%>", HtmlEncode(request.QueryString.Item("id")))
-                    html = html.Replace("<%#SIGNING%>", My.Settings.Signing).Replace("<%#checked%>", If(My.Settings.UseSigning, "block", "none")).Replace("<%#checked1%>", If(My.Settings.UseSigning, "checked", ""))
+                    html = Signed(html)
                 Else
                     Dim reader As StreamReader = Nothing
                     Dim post As String = ""
@@ -181,18 +181,24 @@ Public Class WebServer
             b = My.Resources.replay
             b = b.Replace("<%#tipid%>", p2.Issue.TopicId)
             b = b.Replace("<%#tiptitle%>", p2.Issue.TopicName)
-            b = b.Replace("<%#SIGNING%>", My.Settings.Signing)
-            If My.Settings.UseSigning Then
-                b = b.Replace("<%#checked%>", "block")
-                b = b.Replace("<%#checked1%>", "checked")
-            Else
-                b = b.Replace("<%#checked%>", "none")
-                b = b.Replace("<%#checked1%>", "")
-            End If
-            Ds.Append(b)
+            Ds.Append(Signed(b))
         End If
         Ds.Append("</body></html>")
         Return Ds.ToString()
+    End Function
+    ''' <summary>
+    ''' The reply form b with the saved signature, shown and ticked when UseSigning is set.
+    ''' </summary>
+    Private Function Signed(ByVal b As String) As String
+        b = b.Replace("<%#SIGNING%>", My.Settings.Signing)
+        If My.Settings.UseSigning Then
+            b = b.Replace("<%#checked%>", "block")
+            b = b.Replace("<%#checked1%>", "checked")
+        Else
+            b = b.Replace("<%#checked%>", "none")
+            b = b.Replace("<%#checked1%>", "")
+        End If
+        Return b
     End Function
     Private Sub Msg2Html(ByRef sb As StringBuilder, ByVal a As ArrayList)
         If a.Count > 0 Then
