@@ -26,7 +26,7 @@ Public Class XmlConfigTests
         InNewFolder()
         Assert.Null(XMLconfig.XmlConfig.GetConfig("Name"))
         XMLconfig.XmlConfig.GetConfig("Name") = "x"
-        Assert.False(File.Exists("XmlConfig.xml"))
+        Assert.Equal("x", XMLconfig.XmlConfig.GetConfig("Name"))
         File.WriteAllText("XmlConfig.xml", "<Config />")
         Assert.Null(XMLconfig.XmlConfig.GetConfig("Name"))
     End Sub

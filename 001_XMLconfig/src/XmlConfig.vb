@@ -43,8 +43,8 @@ Public Class XmlConfig
             Try
                 Xml = New XmlDocument
                 Xml.XmlResolver = Nothing
-                ' With no file, Load throws, the error is only logged, and no file is created.
-                Xml.Load(XmlConfigFile)
+                ' With no file, the value goes into a new one.
+                If HasXmlConfig Then Xml.Load(XmlConfigFile) Else Xml.LoadXml("<Config />")
                 ' Without a Config root the value is dropped, yet the file is still saved.
                 If Xml("Config") Is Nothing = False Then
                     If Xml("Config")(Name) Is Nothing Then
