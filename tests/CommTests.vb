@@ -11,6 +11,7 @@ Public Class CommTests
         Assert.Equal("c.js", n.childNodesFileName)
         Assert.Equal("h", n.hint)
         Assert.Equal("", New jsTreeNode("tree.nodes['1_2'] = 'text:x';").childNodesFileName)
+        Assert.Equal("", New jsTreeNode("var tree = new Tree();").Text)
     End Sub
 
     <Fact>

@@ -10,6 +10,7 @@ Public Class ForumTests
         comm.Comm.SetDefuser(LoginAs("alice", "alice123"))
         Dim html As String = Page("/expert/forumlist.asp?typenum=1&roomid=11&page=2")
         Assert.Contains("<title>VB</title>", html)
+        Assert.Contains("本功能还没有实现", Page("/"))
         Assert.Contains("斑竹：" & Environment.NewLine & "carol、" & Environment.NewLine & "dave、", html)
         Assert.Contains("<a  href=""/Expert/ForumList.asp?typenum=1&roomid=11&page=1"">首页</a>", html)
         Assert.Contains("<a  href=""/Expert/ForumList.asp?typenum=1&roomid=11&page=1"">上一页</a>", html)
@@ -78,6 +79,7 @@ Public Class ForumTests
     Public Sub ReplyIsPostedThenRefusedTooFastAndFourthInARow()
         comm.Comm.CL = Nothing
         Assert.Contains("你还没有登录！！", Reply(1, "未登录的回复"))
+        Assert.Contains("你还没有登录！！", New comm.HttpProc(PageUrl & "/replay.aspx", "TopicID=1&Content=x").Proc())
 
         comm.Comm.SetDefuser(LoginAs("alice", "alice123"))
         Assert.Contains("alert('回复成功！');window.parent.location.href='" & PageUrl & "/expert/topicview1.asp?id=1'", Reply(1, "第三次回复"))

@@ -53,6 +53,21 @@ Public Class FrmMainTests
 
     <Fact>
     Public Sub ProgramStartsWithItsPageServerAndCachesTheTree()
+        ' Without ZENVIDEX.mdb in the working folder the window closes after its message box.
+        Environment.CurrentDirectory = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString())).FullName
+        Dim g As New FrmMain
+        Dim t As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub() Application.OpenForms.Cast(Of Form)().Last().Close()
+        t.Start()
+        Try
+            GetType(FrmMain).GetMethod("FrmMain_Load", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {g, EventArgs.Empty})
+        Finally
+            t.Dispose()
+            DirectCast(GetType(FrmMain).GetField("m", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(g), WebServer).HttpServer.Close()
+        End Try
+        Assert.True(g.IsDisposed)
+        Assert.Equal(0, g.tvMain.Nodes.Count)
+
         InFreshDatabase()
         Dim cache As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "tree", "TreeNodeData", "begin.js")
         IO.File.Delete(cache)
@@ -112,6 +127,10 @@ Public Class FrmMainTests
         Assert.Equal("欢迎：bob", f.lLoginText.Text)
         Assert.Equal("C#", Texts(f.tvMain.Nodes(0).Nodes))
         Assert.Equal("1002", comm.Comm.CL("userid").Value)
+        Assert.Null(frmLogin.DefaultUser("nobody"))
+        da.Del(alice)
+        GetType(frmLogin).GetField("_HistoryUsers", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
+        Assert.Null(frmLogin.DefaultUser())
     End Sub
     <Fact>
     Public Sub MessageCheckShowsTheButtonAndPlaysTheSound()

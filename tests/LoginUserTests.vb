@@ -25,6 +25,7 @@ Public Class LoginUserTests
         Dim da As New Da_TB_LoginUser
         Dim alice As New entity_TB_LoginUser With {.UserName = "alice", .Pass = "p1", .ABCDEF = "a", .QWERTOP = "q", .Userid = "1", .Default = &HFF}
         Dim bob As New entity_TB_LoginUser With {.UserName = "鲍勃", .Pass = "p", .ABCDEF = "b", .QWERTOP = "q", .Userid = "2"}
+        Assert.False(da.ExecuteBool("Select From"))
         Assert.True(da.addNew(alice))
         Assert.True(da.addNew(bob))
         alice.Pass = "p2"
@@ -42,5 +43,9 @@ Public Class LoginUserTests
 
         Assert.True(da.Del(alice))
         Assert.Null(Find(da.GetList(), "alice"))
+
+        File.WriteAllBytes("ZENVIDEX.mdb", New Byte() {})
+        Assert.Null(da.GetList())
+        Assert.Contains("TB_LoginUser", da.StrError)
     End Sub
 End Class

@@ -10,7 +10,7 @@ Public Class FrmMain
         t.Start()
         ' The relative file name is resolved against the current working directory, not the
         ' startup path.
-        If System.IO.File.Exists("ZENVIDEX.mdb") = False Then MsgBox("数据库文件［ZENVIDEX.mdb］丢失！") : Dispose()
+        If System.IO.File.Exists("ZENVIDEX.mdb") = False Then MsgBox("数据库文件［ZENVIDEX.mdb］丢失！") : Dispose() : Exit Sub
 
         ' The root tree must exist before CheckDefaultuser, which rebuilds the first root node.
         LoadTreeNodes("begin.js", tvMain.Nodes, True)

@@ -42,14 +42,14 @@ Public Class WebServer
             Dim html As String
             Dim path As String = request.Url.LocalPath.ToLower
             html = ""
-            If "/expert/forumslist.asp|/expert/forumlist.asp|/expert/member/myforum.asp".IndexOf(path) > -1 Then
+            If Array.IndexOf("/expert/forumslist.asp|/expert/forumlist.asp|/expert/member/myforum.asp".Split("|"c), path) > -1 Then
                 html = ProcBbsList(request.Url.PathAndQuery)
             End If
-            If "/expert/topicview1.aspx".IndexOf(path) > -1 Then
+            If "/expert/topicview1.asp" = path Then
                 html = ProcBbsTip(request.Url.PathAndQuery)
             End If
 
-            If "/listmessage.aspx".IndexOf(path) > -1 Then
+            If "/listmessage.aspx" = path Then
                 html = ProcMsg(request.Url.PathAndQuery)
             End If
 
@@ -70,7 +70,7 @@ Public Class WebServer
                             reader.Close()
                         End If
                     End Try
-                    html = ProcReplay(post, request.UrlReferrer.ToString)
+                    html = ProcReplay(post, request.UrlReferrer?.ToString)
                 End If
             End If
             If Len(html) = 0 Then
@@ -290,7 +290,7 @@ Public Class WebServer
 
             sb.AppendLine(comm.RegMatch.Match(key, html, "TITLE"))
             sb.AppendLine("</i></b></font>&nbsp;")
-            If url.IndexOf("ForumList") > 0 Then
+            If url.IndexOf("forumlist") > 0 Then
                 key = "<a href=""/Message_Board/Send.asp\?sendto=(?<BBSADMIN>.*?)"">\1</a>"
 
             Else
@@ -303,7 +303,7 @@ Public Class WebServer
                 For Each m In comm.RegMatch.Matches(key, html)
                     sb.AppendLine(m.Result("${BBSADMIN}") & "、")
                 Next
-            ElseIf url.IndexOf("myforum.asp") = 0 Then
+            ElseIf url.IndexOf("myforum.asp") < 0 Then
                 sb.AppendLine("该版本暂无斑竹！")
 
             End If

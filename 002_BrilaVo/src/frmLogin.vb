@@ -97,15 +97,15 @@ Public Class frmLogin
             If UserName = "" Then
                 If e.Default <> 0 Then
                     ' 默认用户
-                    Exit For
+                    Return e
                 End If
             Else
                 If e.UserName = UserName Then
-                    Exit For
+                    Return e
                 End If
             End If
         Next
-        Return e
+        Return Nothing
     End Function
 
 
@@ -127,6 +127,7 @@ Public Class frmLogin
         Dim al As ArrayList = da.GetList()
         Dim err As String = da.StrError
         da = Nothing
+        If Len(err) > 0 Then MsgBox(err)
 
         _HistoryUsers = Nothing
         _HistoryUsers = New Hashtable

@@ -97,6 +97,7 @@ Public Class DbBase
     Public Function CreateSqlComm(ByVal OleDbCommandText As String, ByVal OleDbParameters As ArrayList, _
         Optional ByVal OleDbCommandType As CommandType = CommandType.Text) As OleDbCommand
         Dim Command As New OleDbCommand
+        Me._StrError = Nothing
         If Not Conn.Connect() Then Me._StrError = Conn.LastError : Return Nothing
         With Command
             .Connection = Conn.ConnObj
@@ -139,7 +140,13 @@ Public Class DbBase
         If objCommand Is Nothing Then Return Nothing
         ' CloseConnection ties the connection to the reader, so the caller must close the reader
         ' to close the connection.
-        Return objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch ex As Exception
+            Me._StrError = ex.Message() & vbCrLf & ex.StackTrace()
+            Me.Conn.ConnObj.Close()
+            Return Nothing
+        End Try
     End Function
 
     Public Function CreateOleDbDataReader(ByVal OleDbCommandText As String, _
@@ -359,6 +366,8 @@ Public Class Da_TB_LoginUser : Inherits DbBase
     Public Function GetList() As ArrayList
         Dim SQL As String = "Select ABCDEF,[Default],Pass,QWERTOP,Userid,[UserName] FROM TB_LoginUser"
         Dim dr As OleDbDataReader = CreateOleDbDataReader(SQL)
+        ' Nothing when the query fails, with the message in StrError.
+        If dr Is Nothing Then Return Nothing
         Dim arr As New ArrayList
         ' cols(5) allocates six slots, indexes 0 to 5.
         Dim cols(5) As Integer

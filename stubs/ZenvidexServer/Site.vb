@@ -222,7 +222,7 @@ Public Class Site
         Dim kinds() As String = {"", "未解决", "已解决", "精华"}
         Dim head As String = "<tr bgcolor=""#ffffff""><td colspan=""2"">&nbsp;&nbsp;<font size=3 color=red><b>" & room.@Name & "</b></font>&nbsp;(" & kinds(CInt(type)) & ")</td></tr>" & vbCrLf & "<tr><td>版主："
         For Each m As String In room.@Moderators.Split(","c)
-            head &= "<a href=""http://message.zenvidex.net/SendMessage.aspx?To=" & m & """>" & m & "</a> "
+            head &= "<a href=""/Message_Board/Send.asp?sendto=" & m & """>" & m & "</a> "
         Next
         head &= "</td></tr>" & vbCrLf & "<tr><td>"
         For t As Integer = 1 To 3

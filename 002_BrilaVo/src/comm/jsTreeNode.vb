@@ -86,7 +86,7 @@ Public Class jsTreeNode
         Dim tmp As String
         ' Only the first single-quoted string ending in ';' is read. Every space is stripped
         ' before splitting, so a value keeps spaces only when they are encoded.
-        tmp = RegMatch.Match("'(?<data>[^\']+)';", Me._jsData, "data")
+        tmp = If(RegMatch.Match("'(?<data>[^\']+)';", Me._jsData, "data"), "")
         tmp = tmp.Replace(" ", "")
 
         Dim props() As String = tmp.Split(";")
