@@ -63,7 +63,7 @@ Public Class FrmMainTests
             GetType(FrmMain).GetMethod("FrmMain_Load", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {g, EventArgs.Empty})
         Finally
             t.Dispose()
-            DirectCast(GetType(FrmMain).GetField("m", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(g), WebServer).HttpServer.Close()
+            DirectCast(GetType(FrmMain).GetField("server", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(g), WebServer).HttpServer.Close()
         End Try
         Assert.True(g.IsDisposed)
         Assert.Equal(0, g.tvMain.Nodes.Count)
@@ -139,7 +139,7 @@ Public Class FrmMainTests
         comm.Comm.SetDefuser(LoginAs("bob", "bob123"))
         Call New ZenvidexMsg().PostMsg("dave", "请看一下")
         comm.Comm.SetDefuser(LoginAs("dave", "dave123"))
-        GetType(FrmMain).GetField("i", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, 0)
+        GetType(FrmMain).GetField("ticks", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, 0)
         Run("TimerMsg_Tick", f.TimerMsg, EventArgs.Empty)
         Assert.True(f.tbMsg.Available)
         Run("tbMsg_Click", f.tbMsg, EventArgs.Empty)

@@ -9,7 +9,7 @@ Partial Class FrmMain
         If disposing AndAlso Not (components Is Nothing) Then
             components.Dispose()
         End If
-        If t.IsAlive Then t.Abort()
+        If serverThread.IsAlive Then serverThread.Abort()
 
 
         MyBase.Dispose(disposing)

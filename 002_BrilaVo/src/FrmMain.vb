@@ -3,11 +3,11 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 Public Class FrmMain
 
-    Private m As New WebServer
-    Dim t As New System.Threading.Thread(AddressOf m.Main)
+    Private server As New WebServer
+    Dim serverThread As New System.Threading.Thread(AddressOf server.Main)
     Private Sub FrmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Visible = False
-        t.Start()
+        serverThread.Start()
         ' The relative file name is resolved against the current working directory, not the
         ' startup path.
         If System.IO.File.Exists("ZENVIDEX.mdb") = False Then MsgBox("数据库文件［ZENVIDEX.mdb］丢失！") : Dispose() : Exit Sub
@@ -19,7 +19,7 @@ Public Class FrmMain
         CheckDefaultuser()
         InitUsersMenu()
         initTipLayOut()
-        ' CheckDefaultuser has just set i to 0, so the first tick checks for messages.
+        ' CheckDefaultuser has just set ticks to 0, so the first tick checks for messages.
         TimerMsg.Start()
         Me.WindowState = FormWindowState.Maximized
         ' The form shows when Load returns. Showing it again here never returns under Mono, whose
@@ -95,12 +95,13 @@ Public Class FrmMain
             End If
         End If
         ' The next timer tick checks for messages for the user just set.
-        i = 0
+        ticks = 0
     End Sub
     ''' <summary>
-    ''' Ticks of TimerMsg (1000 ms). It runs from 0 to 300, and a check happens when i Mod 300 = 0.
+    ''' Ticks of TimerMsg (1000 ms). It runs from 0 to 300, and a check happens when
+    ''' ticks Mod 300 = 0.
     ''' </summary>
-    Dim i As Integer
+    Dim ticks As Integer
     ''' <summary>
     ''' 加载树节点
     ''' </summary>
@@ -321,7 +322,7 @@ Public Class FrmMain
 
     Private Sub TimerMsg_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerMsg.Tick
 
-        If i Mod 300 = 0 Then
+        If ticks Mod 300 = 0 Then
 
             Dim csm As New ZenvidexMsg
             Me.tbMsg.Visible = csm.CheckHasNewMsg()
@@ -330,10 +331,10 @@ Public Class FrmMain
 
             End If
         End If
-        If i = 300 Then
-            i = 0
+        If ticks = 300 Then
+            ticks = 0
         Else
-            i += 1
+            ticks += 1
         End If
 
 
@@ -343,7 +344,7 @@ Public Class FrmMain
         tpTip.ShowTP("http://127.0.0.1:" & CStr(My.Settings.ServerPort) & "/listmessage.aspx", Me.tc)
         tbMsg.Visible = False
         ' The next tick checks again, so the button comes back if messages remain.
-        i = 0
+        ticks = 0
     End Sub
 
     Private Sub tb搜索_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tb搜索.Click
