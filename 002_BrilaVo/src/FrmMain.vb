@@ -324,8 +324,8 @@ Public Class FrmMain
 
         If ticks Mod 300 = 0 Then
 
-            Dim csm As New ZenvidexMsg
-            Me.tbMsg.Visible = csm.CheckHasNewMsg()
+            Dim cm As New ZenvidexMsg
+            Me.tbMsg.Visible = cm.CheckHasNewMsg()
             If Me.tbMsg.Visible Then
                 My.Computer.Audio.Play(IO.Path.Combine("wav", "新消息.wav"))
 

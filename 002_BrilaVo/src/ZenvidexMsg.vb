@@ -61,7 +61,7 @@ Public Class ZenvidexMsg
         If Len(strTo) = 0 Or Len(strContent) = 0 Then Return "请完整填写表单！"
 
         Dim postdata As String = "__VIEWSTATE=dDwxNjAxNjYyNTAzO3Q8O2w8aTwzPjs%2BO2w8dDw7bDxpPDU%2BOz47bDx0PDtsPGk8MT47PjtsPHQ8cDxwPGw8VGV4dDs%2BO2w8Y2NnaGdoZ2o7Pj47Pjs7Pjs%2BPjs%2BPjs%2BPjs%2BHi7GvblTC%2BuduWezGC4uuDFsVBM%3D&tb_ToUserName={0}&tb_Context={1}&btn_Post=%E5%8F%91%E9%80%81%E7%95%99%E8%A8%80"
-        strUrl = String.Format("http://message.zenvidex.net/SendMessage.aspx")
+        strUrl = "http://message.zenvidex.net/SendMessage.aspx"
         strPostdata = String.Format(postdata, strTo, strContent)
         strRefUrl = strUrl
         cookiePost = comm.Comm.CL

@@ -19,8 +19,8 @@ Public Class frmMsgPost
         Return _f.ShowDialog()
     End Function
     Private Sub b_OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles b_OK.Click
-        Dim frmMsg As New ZenvidexMsg
+        Dim cm As New ZenvidexMsg
         ' Whatever PostMsg returns is shown as-is, and the dialog stays open after sending.
-        MsgBox(frmMsg.PostMsg(Me.tb_To.Text, Me.tb_Coutent.Text))
+        MsgBox(cm.PostMsg(Me.tb_To.Text, Me.tb_Coutent.Text))
     End Sub
 End Class
