@@ -127,7 +127,6 @@ Public Class FrmMain
             h.strUrl = strUrl
             h.cookiePost = comm.Comm.CL
             h.encoding = enc
-            h.cookiePost = comm.Comm.CL
             h.Proc()
             cont = h.ResHtml
             If SaveFile Then FileStream.SaveFile(Filename, cont)
@@ -257,7 +256,7 @@ Public Class FrmMain
         If node.Text = "配置我感兴趣的社区" Then MsgBox("该项目还没有实现！") : Exit Sub
 
 
-        If node.Text = "短消息" Then tpTip.ShowTP("http://127.0.0.1:" & CStr(My.Settings.ServerPort) & "/listmessage.aspx", Me.tc) : Exit Sub
+        If node.Text = "短消息" Then tpTip.ShowTP("http://127.0.0.1:" & My.Settings.ServerPort & "/listmessage.aspx", Me.tc) : Exit Sub
 
 
 
@@ -268,7 +267,7 @@ Public Class FrmMain
 
     Public Function U2u(ByVal url As String) As String
         Dim localUrl As New Uri(url)
-        localUrl = New Uri("http://127.0.0.1:" & CStr(My.Settings.ServerPort) & "" & localUrl.PathAndQuery)
+        localUrl = New Uri("http://127.0.0.1:" & My.Settings.ServerPort & localUrl.PathAndQuery)
         Return localUrl.ToString.ToLower
     End Function
 
@@ -341,7 +340,7 @@ Public Class FrmMain
     End Sub
 
     Private Sub tbMsg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbMsg.Click
-        tpTip.ShowTP("http://127.0.0.1:" & CStr(My.Settings.ServerPort) & "/listmessage.aspx", Me.tc)
+        tpTip.ShowTP("http://127.0.0.1:" & My.Settings.ServerPort & "/listmessage.aspx", Me.tc)
         tbMsg.Visible = False
         ' The next tick checks again, so the button comes back if messages remain.
         ticks = 0
