@@ -106,7 +106,7 @@ Public Class FrmMain
     ''' 加载树节点
     ''' </summary>
     Private Sub LoadTreeNodes(ByVal strUrl As String, ByVal Nodes As TreeNodeCollection, Optional ByVal SaveFile As Boolean = True)
-        strUrl = "http://community.zenvidex.net/tree/TreeNodeData/" & strUrl
+        strUrl = comm.Comm.ZENVIDEX_COMINITY_TREENODEDATA_URL & strUrl
 
         Dim cont As String = ""
         Dim pageUri As New Uri(strUrl)
@@ -261,8 +261,8 @@ Public Class FrmMain
 
 
         ' data is checked before url, so a node that has both opens the forum list.
-        If Len(node.data) > 0 Then tpTipsList.ShowTP(U2u("http://community.zenvidex.net/Expert/ForumList.asp?typenum=1&" & node.data), Me.tc) : Exit Sub
-        If Len(node.url) > 0 Then tpTipsList.ShowTP(U2u("http://community.zenvidex.net" & node.url), Me.tc) : Exit Sub
+        If Len(node.data) > 0 Then tpTipsList.ShowTP(U2u(comm.Comm.ZENVIDEX_COMINITY_Forum_URL & node.data), Me.tc) : Exit Sub
+        If Len(node.url) > 0 Then tpTipsList.ShowTP(U2u(comm.Comm.ZENVIDEX_COMINITY_URL & node.url), Me.tc) : Exit Sub
     End Sub
 
     Public Function U2u(ByVal url As String) As String

@@ -115,7 +115,7 @@ Public Class WebServer
         Return html
     End Function
     Private Function ProcBbsTip(ByVal url As String) As String
-        url = "http://community.zenvidex.net" & url
+        url = comm.Comm.ZENVIDEX_COMINITY_URL & url
         url = url.ToLower
         Dim uul As New Uri(url)
         Dim html As String = ""
@@ -254,7 +254,7 @@ Public Class WebServer
         Return sb.ToString
     End Function
     Private Function ProcBbsList(ByVal url As String) As String
-        url = "http://community.zenvidex.net" & url
+        url = comm.Comm.ZENVIDEX_COMINITY_URL & url
         url = url.ToLower
         Dim uul As New Uri(url)
         Dim html As String = ""

@@ -27,7 +27,7 @@ Public Class frmLogin
 
         ' 初始化验证码
         SessionCookie = New CookieCollection             ' 重置Session
-        hp = New comm.HttpProc("http://passport.zenvidex.net/UserLogin.aspx")
+        hp = New comm.HttpProc(comm.Comm.ZENVIDEX_COMINITY_LOGIN_URL)
         hp.strRefUrl = hp.strUrl
 
         ' 请求获取viewstate , clientkey, EventValidation 及 Session
@@ -46,7 +46,7 @@ Public Class frmLogin
         ' 将 SessionCookie  放入集合备用，为用户登陆会话保存
         SessionCookie.Add(hp.cookieGet)
 
-        hp = New comm.HttpProc("http://passport.zenvidex.net/ShowExPwd.aspx")
+        hp = New comm.HttpProc(comm.Comm.ZENVIDEX_COMINITY_IMG_URL)
         hp.cookiePost = SessionCookie
         Try
             re = hp.CreateRequest()
