@@ -117,7 +117,6 @@ Public Class WebServer
     Private Function ProcBbsTip(ByVal url As String) As String
         url = comm.Comm.ZENVIDEX_COMINITY_URL & url
         url = url.ToLower
-        Dim uul As New Uri(url)
         Dim html As String = ""
         Dim p As New comm.HttpProc(url)
         p.cookiePost = comm.Comm.CL
@@ -127,36 +126,36 @@ Public Class WebServer
             Return ""
         End If
         Dim doc As New Xml.XmlDocument
-        Dim p2 As New ZENVIDEX_XML_TIPS
-        Dim Ds As New Text.StringBuilder
+        Dim tips As New ZENVIDEX_XML_TIPS
+        Dim sb As New Text.StringBuilder
         Try
             doc.LoadXml(html)
-            p2.CreateXmlTips(doc)
+            tips.CreateXmlTips(doc)
         Catch ex As Exception
-            Ds.Append(ex.ToString)
+            sb.Append(ex.ToString)
         End Try
-        Ds.Append("<html><head><meta http-equiv=""content-type"" content=""text/html; charset=gb2312""><head><body>")
+        sb.Append("<html><head><meta http-equiv=""content-type"" content=""text/html; charset=gb2312""><head><body>")
         Dim b As String = ""
         b = My.Resources.Issue
         b = b.Replace("<%#comm.config.LbFontName%>", "宋体")
         b = b.Replace("<%#comm.config.LbFontSize%>", "12")
-        b = b.Replace("<%#XML.Issue.TopicName%>", comm.Comm.html(p2.Issue.TopicName))
-        b = b.Replace("<%#XML.Issue.TopicName2%>", comm.Comm.encode(p2.Issue.TopicName))
+        b = b.Replace("<%#XML.Issue.TopicName%>", comm.Comm.html(tips.Issue.TopicName))
+        b = b.Replace("<%#XML.Issue.TopicName2%>", comm.Comm.encode(tips.Issue.TopicName))
 
-        b = b.Replace("<%#XML.Issue.TopicId%>", p2.Issue.TopicId)
+        b = b.Replace("<%#XML.Issue.TopicId%>", tips.Issue.TopicId)
 
-        b = b.Replace("<%#XML.Issue.PostUserName%>", p2.Issue.PostUserName)
-        b = b.Replace("<%#XML.Issue.PostUserNickName%>", comm.Comm.html(p2.Issue.PostUserNickName))
-        b = b.Replace("<%#XML.Issue.ranknum%>", p2.Issue.ranknum)
-        b = b.Replace("<%#XML.Issue.credit%>", p2.Issue.credit)
-        b = b.Replace("<%#XML.Issue.RoomName%>", p2.Issue.RoomName)
-        b = b.Replace("<%#XML.Issue.Point%>", p2.Issue.Point.ToString())
-        b = b.Replace("<%#XML.Issue.ReplyNum%>", p2.Issue.ReplyNum.ToString())
-        b = b.Replace("<%#XML.Issue.PostDateTime%>", p2.Issue.PostDateTime.ToString())
-        b = b.Replace("<%#XML.Issue.Content%>", comm.Comm.html(p2.Issue.Content))
-        Ds.Append(b)
-        If p2.Replys.Count > 0 Then
-            For Each item As C_ZENVIDEX In p2.Replys
+        b = b.Replace("<%#XML.Issue.PostUserName%>", tips.Issue.PostUserName)
+        b = b.Replace("<%#XML.Issue.PostUserNickName%>", comm.Comm.html(tips.Issue.PostUserNickName))
+        b = b.Replace("<%#XML.Issue.ranknum%>", tips.Issue.ranknum)
+        b = b.Replace("<%#XML.Issue.credit%>", tips.Issue.credit)
+        b = b.Replace("<%#XML.Issue.RoomName%>", tips.Issue.RoomName)
+        b = b.Replace("<%#XML.Issue.Point%>", tips.Issue.Point.ToString())
+        b = b.Replace("<%#XML.Issue.ReplyNum%>", tips.Issue.ReplyNum.ToString())
+        b = b.Replace("<%#XML.Issue.PostDateTime%>", tips.Issue.PostDateTime.ToString())
+        b = b.Replace("<%#XML.Issue.Content%>", comm.Comm.html(tips.Issue.Content))
+        sb.Append(b)
+        If tips.Replys.Count > 0 Then
+            For Each item As C_ZENVIDEX In tips.Replys
                 b = My.Resources.Replys
                 b = b.Replace("<%#PostUserName%>", item.PostUserName)
                 b = b.Replace("<%#PostUserNickName%>", comm.Comm.html(item.PostUserNickName))
@@ -169,22 +168,22 @@ Public Class WebServer
                 b = b.Replace("<%#comm.config.LbFontName%>", "宋体")
                 b = b.Replace("<%#comm.config.LbFontSize%>", "12")
 
-                Ds.Append(b)
+                sb.Append(b)
             Next
         Else
-            Ds.Append(My.Resources.noReplays)
+            sb.Append(My.Resources.noReplays)
         End If
-        Ds.Append("<a name=""R""></a>")
+        sb.Append("<a name=""R""></a>")
         If comm.Comm.CL Is Nothing Then
-            Ds.Append("<table><tr><td colspan=""5""><center><font color=red>你还没有登录！！</font></center></td></tr></table>")
+            sb.Append("<table><tr><td colspan=""5""><center><font color=red>你还没有登录！！</font></center></td></tr></table>")
         Else
             b = My.Resources.replay
-            b = b.Replace("<%#tipid%>", p2.Issue.TopicId)
-            b = b.Replace("<%#tiptitle%>", p2.Issue.TopicName)
-            Ds.Append(Signed(b))
+            b = b.Replace("<%#tipid%>", tips.Issue.TopicId)
+            b = b.Replace("<%#tiptitle%>", tips.Issue.TopicName)
+            sb.Append(Signed(b))
         End If
-        Ds.Append("</body></html>")
-        Return Ds.ToString()
+        sb.Append("</body></html>")
+        Return sb.ToString()
     End Function
     ''' <summary>
     ''' The reply form b with the saved signature, shown and ticked when UseSigning is set.
@@ -256,7 +255,7 @@ Public Class WebServer
     Private Function ProcBbsList(ByVal url As String) As String
         url = comm.Comm.ZENVIDEX_COMINITY_URL & url
         url = url.ToLower
-        Dim uul As New Uri(url)
+        Dim pageUri As New Uri(url)
         Dim html As String = ""
         Dim p As New comm.HttpProc(url)
         p.cookiePost = comm.Comm.CL
@@ -268,7 +267,7 @@ Public Class WebServer
         End If
         Dim key As String = ""
         Dim sb As New StringBuilder
-        Dim k As String
+        Dim listUrl As String
         If url.IndexOf("forumslist.asp") > 0 Then
             key = "<tr bgcolor=""#ffffff"" ><td colspan=""2"">&nbsp;&nbsp;<font color=""red"" size=""3"">(?<TITLE>.*?)</font></td></tr>"
         End If
@@ -355,36 +354,34 @@ Public Class WebServer
             Else
                 sb.AppendLine("")
             End If
-            sb.Append(" [<a  href=""" & uul.PathAndQuery & """>刷新</a>]")
+            sb.Append(" [<a  href=""" & pageUri.PathAndQuery & """>刷新</a>]")
             sb.Append(" [<a  href=""http://exit.aspx/"">关闭</a>]")
             sb.AppendLine("</td><tr>")
             sb.AppendLine("    <tr>")
             sb.AppendLine("        <td>")
             sb.AppendLine("            <font color=""#0099CC""><b>问题</b></font>")
             If url.IndexOf("myforum.asp") > 0 Then
-                k = uul.PathAndQuery.ToLower
+                listUrl = pageUri.PathAndQuery.ToLower
                 sb.Append("<font color=""#0099CC""><b>【</b></font>")
                 If url.IndexOf("typenum=1") > 0 Then
                     sb.Append("参于的问题 ")
                 Else
-                    sb.Append("<a href='" & k.Replace("typenum=2", "typenum=1").Replace("typenum=3", "typenum=1") & "'>参于的问题</a> ")
+                    sb.Append("<a href='" & listUrl.Replace("typenum=2", "typenum=1").Replace("typenum=3", "typenum=1") & "'>参于的问题</a> ")
                 End If
 
                 If url.IndexOf("typenum=2") > 0 Then
                     sb.Append("我的问题 ")
                 Else
-                    sb.Append("<a href='" & k.Replace("typenum=1", "typenum=2").Replace("typenum=3", "typenum=2") & "'>我的问题</a> ")
+                    sb.Append("<a href='" & listUrl.Replace("typenum=1", "typenum=2").Replace("typenum=3", "typenum=2") & "'>我的问题</a> ")
                 End If
 
                 If url.IndexOf("typenum=3") > 0 Then
                     sb.Append("得分的问题")
                 Else
-                    sb.Append("<a href='" & k.Replace("typenum=1", "typenum=3").Replace("typenum=2", "typenum=3") & "'>得分的问题</a>")
+                    sb.Append("<a href='" & listUrl.Replace("typenum=1", "typenum=3").Replace("typenum=2", "typenum=3") & "'>得分的问题</a>")
                 End If
                 sb.Append("<font color=""#0099CC""><b>】</b>&nbsp;</font>")
             ElseIf url.IndexOf("forumslist.asp") > 0 Then
-                Dim s As String
-                s = uul.PathAndQuery.ToLower
                 sb.AppendLine("&nbsp;<font color=""#0099CC""><b>【</b></font>")
                 sb.Append("<a href='/Expert/member/MyForum.asp?typenum=1'>我的问题</a> ")
                 sb.Append("<a href='/Expert/member/MyForum.asp?typenum=2'>参于的问题</a> ")
