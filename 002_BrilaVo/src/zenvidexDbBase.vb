@@ -159,7 +159,7 @@ End Class
 
 Public Class entity_TB_LoginUser
     ''' <summary>
-    ''' These types and lengths match the parameters Da_TB_LoginUser builds for each column.
+    ''' Da_TB_LoginUser builds each column's parameter with these types and lengths.
     ''' </summary>
     Public Const COL_TYPE_ABCDEF As OleDbType = OleDbType.WChar
     Public Const COL_LEN_ABCDEF As Integer = 255
@@ -261,7 +261,7 @@ Public Class Da_TB_LoginUser : Inherits DbBase
         Dim paras As New ArrayList
         Dim Para As OleDbParameter
 
-        Para = New OleDbParameter("@UserName", OleDbType.WChar, 50, "@UserName")
+        Para = New OleDbParameter("@UserName", entity_TB_LoginUser.COL_TYPE_USERNAME, entity_TB_LoginUser.COL_LEN_USERNAME, "@UserName")
         Para.Value = entity.UserName
         paras.Add(Para)
 
@@ -275,7 +275,7 @@ Public Class Da_TB_LoginUser : Inherits DbBase
         Dim SQL As String = "UPDATE TB_LoginUser SET [Default] = ?  "
         Dim paras As New ArrayList
         Dim Para As OleDbParameter
-        Para = New OleDbParameter("@Default", OleDbType.UnsignedTinyInt, 4, "@Default")
+        Para = New OleDbParameter("@Default", entity_TB_LoginUser.COL_TYPE_DEFAULT, entity_TB_LoginUser.COL_LEN_DEFAULT, "@Default")
         Para.Value = False
         paras.Add(Para)
         ExecuteBool(SQL, paras)
@@ -285,11 +285,11 @@ Public Class Da_TB_LoginUser : Inherits DbBase
         SQL = "UPDATE TB_LoginUser SET [Default] = ?  Where [UserName] = ?"
         ' A new parameter object is needed because one already added to a command cannot join
         ' another command's collection.
-        Para = New OleDbParameter("@Default", OleDbType.UnsignedTinyInt, 4, "@Default")
+        Para = New OleDbParameter("@Default", entity_TB_LoginUser.COL_TYPE_DEFAULT, entity_TB_LoginUser.COL_LEN_DEFAULT, "@Default")
         Para.Value = entity.Default
         paras.Add(Para)
 
-        Para = New OleDbParameter("@UserName", OleDbType.WChar, 50, "@UserName")
+        Para = New OleDbParameter("@UserName", entity_TB_LoginUser.COL_TYPE_USERNAME, entity_TB_LoginUser.COL_LEN_USERNAME, "@UserName")
         Para.Value = entity.UserName
         paras.Add(Para)
 
@@ -303,28 +303,28 @@ Public Class Da_TB_LoginUser : Inherits DbBase
         Dim SQL As String = "UPDATE TB_LoginUser SET ABCDEF = ? ,[Default] = ? ,Pass = ? ,QWERTOP = ? ,Userid = ?  Where [UserName] = ?"
         Dim paras As New ArrayList
         Dim Para As OleDbParameter
-        Para = New OleDbParameter("@ABCDEF", OleDbType.WChar, 255, "@ABCDEF")
+        Para = New OleDbParameter("@ABCDEF", entity_TB_LoginUser.COL_TYPE_ABCDEF, entity_TB_LoginUser.COL_LEN_ABCDEF, "@ABCDEF")
         Para.Value = entity.ABCDEF
         paras.Add(Para)
 
-        Para = New OleDbParameter("@Default", OleDbType.UnsignedTinyInt, 4, "@Default")
+        Para = New OleDbParameter("@Default", entity_TB_LoginUser.COL_TYPE_DEFAULT, entity_TB_LoginUser.COL_LEN_DEFAULT, "@Default")
         Para.Value = entity.Default
         paras.Add(Para)
 
-        Para = New OleDbParameter("@Pass", OleDbType.WChar, 50, "@Pass")
+        Para = New OleDbParameter("@Pass", entity_TB_LoginUser.COL_TYPE_PASS, entity_TB_LoginUser.COL_LEN_PASS, "@Pass")
         Para.Value = entity.Pass
         paras.Add(Para)
 
-        Para = New OleDbParameter("@QWERTOP", OleDbType.WChar, 10, "@QWERTOP")
+        Para = New OleDbParameter("@QWERTOP", entity_TB_LoginUser.COL_TYPE_QWERTOP, entity_TB_LoginUser.COL_LEN_QWERTOP, "@QWERTOP")
         Para.Value = entity.QWERTOP
         paras.Add(Para)
 
-        Para = New OleDbParameter("@Userid", OleDbType.WChar, 10, "@Userid")
+        Para = New OleDbParameter("@Userid", entity_TB_LoginUser.COL_TYPE_USERID, entity_TB_LoginUser.COL_LEN_USERID, "@Userid")
         Para.Value = entity.Userid
         paras.Add(Para)
 
         ' UserName goes last because it fills the WHERE placeholder.
-        Para = New OleDbParameter("@UserName", OleDbType.WChar, 50, "@UserName")
+        Para = New OleDbParameter("@UserName", entity_TB_LoginUser.COL_TYPE_USERNAME, entity_TB_LoginUser.COL_LEN_USERNAME, "@UserName")
         Para.Value = entity.UserName
         paras.Add(Para)
 
@@ -336,27 +336,27 @@ Public Class Da_TB_LoginUser : Inherits DbBase
         Dim paras As New ArrayList
         Dim Para As OleDbParameter
         ' Parameters follow the column list order in the INSERT.
-        Para = New OleDbParameter("@ABCDEF", OleDbType.WChar, 255, "@ABCDEF")
+        Para = New OleDbParameter("@ABCDEF", entity_TB_LoginUser.COL_TYPE_ABCDEF, entity_TB_LoginUser.COL_LEN_ABCDEF, "@ABCDEF")
         Para.Value = entity.ABCDEF
         paras.Add(Para)
 
-        Para = New OleDbParameter("@Default", OleDbType.UnsignedTinyInt, 4, "@Default")
+        Para = New OleDbParameter("@Default", entity_TB_LoginUser.COL_TYPE_DEFAULT, entity_TB_LoginUser.COL_LEN_DEFAULT, "@Default")
         Para.Value = entity.Default
         paras.Add(Para)
 
-        Para = New OleDbParameter("@Pass", OleDbType.WChar, 50, "@Pass")
+        Para = New OleDbParameter("@Pass", entity_TB_LoginUser.COL_TYPE_PASS, entity_TB_LoginUser.COL_LEN_PASS, "@Pass")
         Para.Value = entity.Pass
         paras.Add(Para)
 
-        Para = New OleDbParameter("@QWERTOP", OleDbType.WChar, 10, "@QWERTOP")
+        Para = New OleDbParameter("@QWERTOP", entity_TB_LoginUser.COL_TYPE_QWERTOP, entity_TB_LoginUser.COL_LEN_QWERTOP, "@QWERTOP")
         Para.Value = entity.QWERTOP
         paras.Add(Para)
 
-        Para = New OleDbParameter("@Userid", OleDbType.WChar, 10, "@Userid")
+        Para = New OleDbParameter("@Userid", entity_TB_LoginUser.COL_TYPE_USERID, entity_TB_LoginUser.COL_LEN_USERID, "@Userid")
         Para.Value = entity.Userid
         paras.Add(Para)
 
-        Para = New OleDbParameter("@UserName", OleDbType.WChar, 50, "@UserName")
+        Para = New OleDbParameter("@UserName", entity_TB_LoginUser.COL_TYPE_USERNAME, entity_TB_LoginUser.COL_LEN_USERNAME, "@UserName")
         Para.Value = entity.UserName
         paras.Add(Para)
 
