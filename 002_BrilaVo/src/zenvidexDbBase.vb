@@ -35,7 +35,7 @@ Public Class DbBase
 
     Public Function ExecuteBool(ByVal OleDbCommandText As String, ByVal OleDbParameters As ArrayList, _
         Optional ByVal OleDbCommandType As CommandType = CommandType.Text) As Boolean
-        Return Me.ExecuteNonQuery(OleDbCommandText, OleDbParameters, OleDbCommandType) >= 0 And Len(Me.StrError) = Nothing
+        Return Me.ExecuteNonQuery(OleDbCommandText, OleDbParameters, OleDbCommandType) >= 0 And Len(Me.StrError) = 0
     End Function
 
     Public Function ExecuteBool(ByVal OleDbCommandText As String, _
@@ -66,7 +66,7 @@ Public Class DbBase
     Optional ByVal OleDbCommandType As CommandType = CommandType.Text) As Object
         Return ExecuteScalar(OleDbCommandText, Nothing, OleDbCommandType)
     End Function
-    Public Function LoadDateSet( _
+    Public Function LoadDataSet( _
     ByVal OleDbCommandText As String, _
         ByVal OleDbParameters As ArrayList, _
     Optional ByVal OleDbCommandType As CommandType = CommandType.Text) As DataSet
@@ -88,10 +88,10 @@ Public Class DbBase
         Return dst
     End Function
 
-    Public Function LoadDateSet( _
+    Public Function LoadDataSet( _
     ByVal OleDbCommandText As String, _
     Optional ByVal OleDbCommandType As CommandType = CommandType.Text) As DataSet
-        Return LoadDateSet(OleDbCommandText, Nothing, OleDbCommandType)
+        Return LoadDataSet(OleDbCommandText, Nothing, OleDbCommandType)
     End Function
 
     Public Function CreateSqlComm(ByVal OleDbCommandText As String, ByVal OleDbParameters As ArrayList, _
@@ -371,17 +371,17 @@ Public Class Da_TB_LoginUser : Inherits DbBase
         Dim arr As New ArrayList
         ' cols(5) allocates six slots, indexes 0 to 5.
         Dim cols(5) As Integer
-        Dim needCol As Boolean = False
+        Dim hasCols As Boolean = False
         Do While dr.Read
             ' Ordinals are looked up once, on the first row, and reused.
-            If Not needCol Then
+            If Not hasCols Then
                 cols(0) = dr.GetOrdinal("ABCDEF")
                 cols(1) = dr.GetOrdinal("Default")
                 cols(2) = dr.GetOrdinal("Pass")
                 cols(3) = dr.GetOrdinal("QWERTOP")
                 cols(4) = dr.GetOrdinal("Userid")
                 cols(5) = dr.GetOrdinal("UserName")
-                needCol = True
+                hasCols = True
             End If
             Dim entity As New entity_TB_LoginUser
             ' NULL columns become "" or 0, so callers never see DBNull.
