@@ -71,15 +71,14 @@ Public Class ZENVIDEX_XML_TIPS
                 Issue = procXml(XmlIssue)
             End If
             If Not XmlReplys Is Nothing Then
-                Dim Dom As Collections.IEnumerator = Nothing
-                Dim _Replys As ArrayList = New ArrayList
+                Dim replyList As ArrayList = New ArrayList
                 Dim Node As C_ZENVIDEX
                 Dim n As Xml.XmlNode
                 For Each n In XmlReplys
                     Node = procXml(n)
-                    _Replys.Add(Node)
+                    replyList.Add(Node)
                 Next
-                Replys = _Replys
+                Replys = replyList
             End If
         End If
         Return Me
